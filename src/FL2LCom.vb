@@ -630,7 +630,7 @@ Module FL2LCom
     Sub UFileAddA()
         Dim ia, ic, ib As Integer
         ic = 0
-        For ib = 2 To 6
+        For ib = 1 To 6
             If UFileA(ib) = UFileA(0) Then
                 ' Slot 0 holds the file just opened. If it is already at ib, shifting slots
                 ' 0..ib-1 down overwrites that duplicate. For example, A,B,C with C opened becomes

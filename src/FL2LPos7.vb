@@ -1395,7 +1395,7 @@ Public Class FL2LPos7
         If Mstat = 0 Then
             LabBuf = ""
         Else
-            rtime = TimeMax * Ktime / Ntime
+            rtime = FL2LCom.TimeMax * Ktime / Ntime
             LabBuf = "時間＝" + Str(rtime)
         End If
         Lab5Buf = "流跡線図　　　" + "軸方向長さの基準分割数＝" + Str(MeshStd)
