@@ -153,6 +153,9 @@ Module FL2LCom
         dd = stF.ReadLine().Split(",") : Ngaus = dd(1)
         If IncVisc = 1 Then
             dd = stF.ReadLine().Split(",") : Ndim = dd(1)
+        Else
+            ' Without the line each boundary row holds one value, VfixP(ia, 1).
+            Ndim = 1
         End If
         ' All arrays are 1-based and index 0 is unused.
         ReDim NNelem(Nelem, 8), X(Npoint), Y(Npoint), Nrest(Nbound)
