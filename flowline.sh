@@ -25,6 +25,7 @@ export MONO_IOMAP=all
 case "$1" in
   test)
     dotnet build tests/FlowLine.Tests -c Release
+    bash stubs/pdf-printer.sh
     packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
     on_screen mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
       tests/FlowLine.Tests/bin/Release/net48/FlowLine.Tests.dll -parallel none -noshadow

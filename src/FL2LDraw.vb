@@ -565,7 +565,6 @@ Public Class FL2LDraw
         g.DrawString(Title, fontTitle, brsFore, 20, 20)
         ' Always printed at 600x450, whatever the box size.
         g.DrawImage(PictureBox1.Image, 20, 60, 600, 450)
-        g.Dispose()
     End Sub
     Private Sub FL2DDraw_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         If KmouseDchange > 0 Then Call ReDrawExe()

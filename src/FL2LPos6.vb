@@ -1273,7 +1273,6 @@ Public Class FL2LPos6
         ' size.
         gr.DrawImage(PictureBox1.Image, 20, lineY, 600, 450)
 
-        gr.Dispose()
 
     End Sub
 

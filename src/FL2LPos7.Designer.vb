@@ -28,6 +28,7 @@ Partial Class FL2LPos7
         Me.RadioButton1 = New System.Windows.Forms.RadioButton()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.Button5 = New System.Windows.Forms.Button()
+        Me.Button6 = New System.Windows.Forms.Button()
         Me.Label5 = New System.Windows.Forms.Label()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.TextBox1 = New System.Windows.Forms.TextBox()
@@ -253,6 +254,16 @@ Partial Class FL2LPos7
         Me.TextBox4.Size = New System.Drawing.Size(50, 19)
         Me.TextBox4.TabIndex = 29
         '
+        'Button6
+        '
+        Me.Button6.BackColor = System.Drawing.SystemColors.GradientInactiveCaption
+        Me.Button6.Location = New System.Drawing.Point(440, 16)
+        Me.Button6.Name = "Button6"
+        Me.Button6.Size = New System.Drawing.Size(80, 24)
+        Me.Button6.TabIndex = 30
+        Me.Button6.Text = "コピー印刷"
+        Me.Button6.UseVisualStyleBackColor = False
+        '
         'FL2LPos7
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 12)
@@ -268,6 +279,7 @@ Partial Class FL2LPos7
         Me.Controls.Add(Me.TextBox1)
         Me.Controls.Add(Me.Label6)
         Me.Controls.Add(Me.Label5)
+        Me.Controls.Add(Me.Button6)
         Me.Controls.Add(Me.Button5)
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.Button4)
@@ -301,6 +313,7 @@ Partial Class FL2LPos7
     Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents Button6 As System.Windows.Forms.Button
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox

@@ -1094,6 +1094,13 @@ Public Class FL2LPos7
 
     End Sub
 
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+
+        PrintDocument1.Print()
+        System.Windows.Forms.Application.DoEvents()
+
+    End Sub
+
     ''' <summary>
     ''' DrawReversibleFrame works in screen coordinates, so the corners are ordered first and then
     ''' converted with PointToScreen.
@@ -1372,7 +1379,6 @@ Public Class FL2LPos7
         m = m + size
         ' Prints the on-screen bitmap at a fixed 600x450, whatever the picture size.
         G.DrawImage(PictureBox1.Image, 20, m, 600, 450)
-        G.Dispose()
 
     End Sub
 

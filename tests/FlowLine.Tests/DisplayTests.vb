@@ -66,6 +66,21 @@ Public Class DisplayTests
     End Sub
 
     <Fact>
+    Public Sub PrintButtonsPrintAPage()
+        Dim pdfs As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        IO.Directory.CreateDirectory(pdfs)
+        Dim before As Integer = IO.Directory.GetFiles(pdfs).Length
+        Show(Of FL2LPos6)("channel", "", 1.0F).Button1.PerformClick()
+        Show(Of FL2LPos7)("channel", "", 1.0F).Button6.PerformClick()
+        ' The PDF printer writes the pages a moment after the jobs are sent.
+        For i As Integer = 1 To 60
+            If IO.Directory.GetFiles(pdfs).Length >= before + 2 Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.Equal(before + 2, IO.Directory.GetFiles(pdfs).Length)
+    End Sub
+
+    <Fact>
     Public Sub MenuAndTracerRefuseWhatTheyCannotUse()
         Dim pos5 As New FL2LPos5
         pos5.Show()
