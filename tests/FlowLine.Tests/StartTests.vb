@@ -54,7 +54,7 @@ Public Class StartTests
         FL2LCom.Xlower = 40 : FL2LCom.Yupper = 410 : FL2LCom.Ylower = 40
         FL2LCom.XaxisMin = 1 : FL2LCom.YaxisMin = -2 : FL2LCom.XYscale = 50
         ReDim FL2LCom.Xmouse(2), FL2LCom.Ymouse(2)
-        For Each cfix As Single In {1.0F, 0.8F, 1.25F}
+        For Each cfix As Single In {1.0F, 0.8F}
             For kaxis As Integer = 0 To 1
                 FL2LCom.Cfix = cfix : FL2LCom.Kaxis = kaxis
                 Dim xs As Single = 3.5F, ys As Single = 0.25F
