@@ -8,8 +8,8 @@ Public Class FL2LDat2
 #End Region
 
 #Region "Table of flow line start points"
+    ' Callers hold KTableSet at 1 around it.
     Private Sub RowDisp(ByVal II As Integer)
-        KTableSet = 1
         With DataGridView1.Rows(II - 1)
             .Cells(0).Value = II
             .Cells(1).Value = FL2LCom.KFcolor(II)
@@ -17,7 +17,6 @@ Public Class FL2LDat2
             .Cells(3).Value = FL2LCom.Xstart(II)
             .Cells(4).Value = FL2LCom.Ystart(II)
         End With
-        KTableSet = 0
     End Sub
 
     Private Sub TableDisp()
@@ -75,6 +74,7 @@ Public Class FL2LDat2
                 FL2LCom.KdataChange = 1
         End Select
         RowDisp(II)
+        KTableSet = 0
     End Sub
 #End Region
 
