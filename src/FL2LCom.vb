@@ -87,130 +87,140 @@ Module FL2LCom
             Case 1
                 gr.DrawLine(dpn, Xlower, Ylower, Xupper, Ylower)
         End Select
+        dpn.Dispose()
     End Sub
     Sub CfileIn1U(ByVal fxx As String)
         Dim stF As StreamReader = New StreamReader(fxx)
         Dim VStr As String
         Dim dd() As String
-        ' Skips three header lines. Field 1 of the fourth line is Mstat, and when Mstat > 0 the
-        ' next line holds TimeMax in field 1 and Ntime in field 3.
-        VStr = stF.ReadLine() : VStr = stF.ReadLine() : VStr = stF.ReadLine()
-        VStr = stF.ReadLine()
-        dd = VStr.Split(",")
-        Mstat = dd(1)
-        If Mstat > 0 Then
+        Try
+            ' Skips three header lines. Field 1 of the fourth line is Mstat, and when Mstat > 0 the
+            ' next line holds TimeMax in field 1 and Ntime in field 3.
+            VStr = stF.ReadLine() : VStr = stF.ReadLine() : VStr = stF.ReadLine()
             VStr = stF.ReadLine()
             dd = VStr.Split(",")
-            TimeMax = dd(1)
-            Ntime = dd(3)
-        End If
-        ' Reads until the isothermal or non-isothermal flow marker line.
-        Do
-            VStr = stF.ReadLine()
-            If VStr = "等温流" Then
-                KindTherm = 0 : Exit Do
-            ElseIf VStr = "非等温流" Then
-                KindTherm = 1 : Exit Do
+            Mstat = dd(1)
+            If Mstat > 0 Then
+                VStr = stF.ReadLine()
+                dd = VStr.Split(",")
+                TimeMax = dd(1)
+                Ntime = dd(3)
             End If
-        Loop
-        stF.Close()
+            ' Reads until the isothermal or non-isothermal flow marker line, and raises at the end of
+            ' the file without one.
+            Do
+                VStr = stF.ReadLine()
+                If VStr = "等温流" Then
+                    KindTherm = 0 : Exit Do
+                ElseIf VStr = "非等温流" Then
+                    KindTherm = 1 : Exit Do
+                ElseIf VStr Is Nothing Then
+                    Throw New EndOfStreamException()
+                End If
+            Loop
+        Finally
+            stF.Close()
+        End Try
     End Sub
     Sub DfileInput2U(ByVal fxx As String)
         Dim stF As StreamReader = New StreamReader(fxx)
         Dim dd() As String
         Dim VStr As String
         Dim ia, ib, ic As Integer
-        dd = stF.ReadLine().Split(",")
-        ' A wrong header shows a message and returns without raising, so the caller's Try does not
-        ' see it.
-        If dd(0) <> "プログラム名" Then
-            MsgBox("構造のUTF-8データファイルとは違います！", , "データエラー")
-            stF.Close() : Return
-        End If
-        If dd(1) <> "FlowLiq" Then
-            MsgBox("構造データファイルが違います！", , "データエラー")
-            stF.Close() : Return
-        End If
-        Title = stF.ReadLine()
-        dd = stF.ReadLine().Split(",") : Ntype = dd(1)
-        dd = stF.ReadLine().Split(",") : IncVisc = dd(1)
-        dd = stF.ReadLine().Split(",") : Npoint = dd(1)
-        dd = stF.ReadLine().Split(",") : Nelem = dd(1)
-        dd = stF.ReadLine().Split(",") : Nbound = dd(1)
-        ' The line layout depends on IncVisc. NBtemp, Kvisc, two extra lines and Ndim are present
-        ' only when it is 1.
-        If IncVisc = 1 Then
-            dd = stF.ReadLine().Split(",") : NBtemp = dd(1)
-            dd = stF.ReadLine().Split(",") : Nflux = dd(1)
-            dd = stF.ReadLine().Split(",") : Kvisc = dd(1)
-        Else
-            dd = stF.ReadLine().Split(",") : Nflux = dd(1)
-        End If
-        dd = stF.ReadLine().Split(",") : KBodyForce = dd(1)
-        If IncVisc = 1 Then
-            VStr = stF.ReadLine() : VStr = stF.ReadLine()
-        End If
-        dd = stF.ReadLine().Split(",") : Ngaus = dd(1)
-        If IncVisc = 1 Then
-            dd = stF.ReadLine().Split(",") : Ndim = dd(1)
-        Else
-            ' Without the line each boundary row holds one value, VfixP(ia, 1).
-            Ndim = 1
-        End If
-        ' All arrays are 1-based and index 0 is unused.
-        ReDim NNelem(Nelem, 8), X(Npoint), Y(Npoint), Nrest(Nbound)
-        ReDim JfixP(Nbound, Ndim), VfixP(Nbound, Ndim)
-        ReDim NTrestP(NBtemp), TempFixP(NBtemp), Kpflux(Nflux, 3), Pnorm(Nflux)
-        ' Each section starts with one header line, which is skipped. The boundary, temperature
-        ' and flux sections have no header line when their count is 0.
-        VStr = stF.ReadLine()
-        For ia = 1 To Nelem
+        Try
             dd = stF.ReadLine().Split(",")
-            For ib = 1 To 8
-                NNelem(ia, ib) = dd(ib)
-            Next ib
-        Next ia
-        VStr = stF.ReadLine()
-        For ia = 1 To Npoint
-            dd = stF.ReadLine().Split(",")
-            X(ia) = dd(1) : Y(ia) = dd(2)
-        Next ia
-        If Nbound > 0 Then
+            ' A wrong header shows a message and returns without raising, so the caller's Try does not
+            ' see it.
+            If dd(0) <> "プログラム名" Then
+                MsgBox("構造のUTF-8データファイルとは違います！", , "データエラー")
+                stF.Close() : Return
+            End If
+            If dd(1) <> "FlowLiq" Then
+                MsgBox("構造データファイルが違います！", , "データエラー")
+                stF.Close() : Return
+            End If
+            Title = stF.ReadLine()
+            dd = stF.ReadLine().Split(",") : Ntype = dd(1)
+            dd = stF.ReadLine().Split(",") : IncVisc = dd(1)
+            dd = stF.ReadLine().Split(",") : Npoint = dd(1)
+            dd = stF.ReadLine().Split(",") : Nelem = dd(1)
+            dd = stF.ReadLine().Split(",") : Nbound = dd(1)
+            ' The line layout depends on IncVisc. NBtemp, Kvisc, two extra lines and Ndim are present
+            ' only when it is 1.
+            If IncVisc = 1 Then
+                dd = stF.ReadLine().Split(",") : NBtemp = dd(1)
+                dd = stF.ReadLine().Split(",") : Nflux = dd(1)
+                dd = stF.ReadLine().Split(",") : Kvisc = dd(1)
+            Else
+                dd = stF.ReadLine().Split(",") : Nflux = dd(1)
+            End If
+            dd = stF.ReadLine().Split(",") : KBodyForce = dd(1)
+            If IncVisc = 1 Then
+                VStr = stF.ReadLine() : VStr = stF.ReadLine()
+            End If
+            dd = stF.ReadLine().Split(",") : Ngaus = dd(1)
+            If IncVisc = 1 Then
+                dd = stF.ReadLine().Split(",") : Ndim = dd(1)
+            Else
+                ' Without the line each boundary row holds one value, VfixP(ia, 1).
+                Ndim = 1
+            End If
+            ' All arrays are 1-based and index 0 is unused.
+            ReDim NNelem(Nelem, 8), X(Npoint), Y(Npoint), Nrest(Nbound)
+            ReDim JfixP(Nbound, Ndim), VfixP(Nbound, Ndim)
+            ReDim NTrestP(NBtemp), TempFixP(NBtemp), Kpflux(Nflux, 3), Pnorm(Nflux)
+            ' Each section starts with one header line, which is skipped. The boundary, temperature
+            ' and flux sections have no header line when their count is 0.
             VStr = stF.ReadLine()
-            For ia = 1 To Nbound
+            For ia = 1 To Nelem
                 dd = stF.ReadLine().Split(",")
-                Nrest(ia) = dd(1)
-                If IncVisc = 0 Then
-                    VfixP(ia, 1) = dd(2)
-                Else
-                    For ib = 1 To Ndim
-                        ' Each dimension takes a flag/value pair after the node number: dimension
-                        ' 1 reads dd(2), dd(3) and dimension 2 reads dd(4), dd(5).
-                        ic = 2 * ib - 1
-                        JfixP(ia, ib) = dd(ic + 1)
-                        VfixP(ia, ib) = dd(ic + 2)
-                    Next ib
-                End If
+                For ib = 1 To 8
+                    NNelem(ia, ib) = dd(ib)
+                Next ib
             Next ia
-        End If
-        If IncVisc = 1 Then
-            If NBtemp > 0 Then
+            VStr = stF.ReadLine()
+            For ia = 1 To Npoint
+                dd = stF.ReadLine().Split(",")
+                X(ia) = dd(1) : Y(ia) = dd(2)
+            Next ia
+            If Nbound > 0 Then
                 VStr = stF.ReadLine()
-                For ia = 1 To NBtemp
+                For ia = 1 To Nbound
                     dd = stF.ReadLine().Split(",")
-                    NTrestP(ia) = dd(1) : TempFixP(ia) = dd(2)
+                    Nrest(ia) = dd(1)
+                    If IncVisc = 0 Then
+                        VfixP(ia, 1) = dd(2)
+                    Else
+                        For ib = 1 To Ndim
+                            ' Each dimension takes a flag/value pair after the node number: dimension
+                            ' 1 reads dd(2), dd(3) and dimension 2 reads dd(4), dd(5).
+                            ic = 2 * ib - 1
+                            JfixP(ia, ib) = dd(ic + 1)
+                            VfixP(ia, ib) = dd(ic + 2)
+                        Next ib
+                    End If
                 Next ia
             End If
-        End If
-        If Nflux > 0 Then
-            VStr = stF.ReadLine()
-            For ia = 1 To Nflux
-                dd = stF.ReadLine().Split(",")
-                Kpflux(ia, 1) = dd(1) : Kpflux(ia, 2) = dd(2)
-                Kpflux(ia, 3) = dd(3) : Pnorm(ia) = dd(4)
-            Next ia
-        End If
-        stF.Close()
+            If IncVisc = 1 Then
+                If NBtemp > 0 Then
+                    VStr = stF.ReadLine()
+                    For ia = 1 To NBtemp
+                        dd = stF.ReadLine().Split(",")
+                        NTrestP(ia) = dd(1) : TempFixP(ia) = dd(2)
+                    Next ia
+                End If
+            End If
+            If Nflux > 0 Then
+                VStr = stF.ReadLine()
+                For ia = 1 To Nflux
+                    dd = stF.ReadLine().Split(",")
+                    Kpflux(ia, 1) = dd(1) : Kpflux(ia, 2) = dd(2)
+                    Kpflux(ia, 3) = dd(3) : Pnorm(ia) = dd(4)
+                Next ia
+            End If
+        Finally
+            stF.Close()
+        End Try
     End Sub
     Sub DfileInputU(ByVal fxx As String)
         Dim stF As StreamReader = New StreamReader(fxx)
@@ -236,7 +246,7 @@ Module FL2LCom
             DfileInput2U(Fstruct)
         Catch ex As Exception
             MsgBox("構造ファイルを読み込めません！", , "データエラー")
-            Return
+            stF.Close() : Return
         End Try
         If Fdata <> "" Then Title = Fdata
         dd = stF.ReadLine().Split(",") : Fy = dd(1)

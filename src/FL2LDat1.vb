@@ -52,55 +52,61 @@ Public Class FL2LDat1
 
         'Read file
         fr = New System.IO.StreamReader(fxx)
-        'Mstat: 0...Data from Go-3D; 1...Data from Go-2D, NS
-        If FL2LCom.Mstat = 0 Then
-            Do
+        Try
+            'Mstat: 0...Data from Go-3D; 1...Data from Go-2D, NS
+            If FL2LCom.Mstat = 0 Then
+                Do
+                    Fxstr = fr.ReadLine
+                    If Fxstr Is Nothing Then Throw New System.IO.EndOfStreamException()
+                Loop Until Fxstr = "＊＊ 速度・圧力等の出力 ＊＊"
                 Fxstr = fr.ReadLine
-            Loop Until Fxstr = "＊＊ 速度・圧力等の出力 ＊＊"
-            Fxstr = fr.ReadLine
-            For NP = 1 To FL2LCom.Npoint
-                II = NP * 2 - 1
+                For NP = 1 To FL2LCom.Npoint
+                    II = NP * 2 - 1
+                    Fxstr = fr.ReadLine
+                    Cbuf = Fxstr.Split(","c)
+                    FL2LCom.Tfp(II) = CSng(Cbuf(1))
+                    FL2LCom.Tfp(II + 1) = CSng(Cbuf(2))
+                Next NP
+            Else
+                Do
+                    Fxstr = fr.ReadLine
+                    Cbuf = Fxstr.Split(","c)
+                Loop Until Cbuf(0) = "＜時間メッシュ番号、時間＞" AndAlso CInt(Cbuf(1)) = 1
                 Fxstr = fr.ReadLine
-                Cbuf = Fxstr.Split(","c)
-                FL2LCom.Tfp(II) = CSng(Cbuf(1))
-                FL2LCom.Tfp(II + 1) = CSng(Cbuf(2))
-            Next NP
-        Else
-            Do
                 Fxstr = fr.ReadLine
-                Cbuf = Fxstr.Split(","c)
-            Loop Until Cbuf(0) = "＜時間メッシュ番号、時間＞" AndAlso CInt(Cbuf(1)) = 1
-            Fxstr = fr.ReadLine
-            Fxstr = fr.ReadLine
-            For NP = 1 To FL2LCom.Npoint
-                II = NP * 2 - 1
-                Fxstr = fr.ReadLine
-                Cbuf = Fxstr.Split(","c)
-                FL2LCom.Tfp(II) = CSng(Cbuf(1))
-                FL2LCom.Tfp(II + 1) = CSng(Cbuf(2))
-            Next NP
-        End If
-        Do
-            Fxstr = fr.ReadLine
-        Loop Until Fxstr = "＊＊ 要素辺の流出入量の出力 ＊＊"
-        Fxstr = fr.ReadLine
-
-        Do
-            Fxstr = fr.ReadLine
-            Cbuf = Fxstr.Split(","c)
-            ' A first field of 7 or more characters ends the edge rows.
-            If Len(Cbuf(0)) >= 7 Then Exit Do
-            For I = 1 To 3
-                KPF(I) = CInt(Cbuf(I))
-            Next I
-            ' A negative value in column 5 flags all three nodes of that edge.
-            If CSng(Cbuf(5)) < 0 Then
-                For I = 1 To 3
-                    KFLpoint(KPF(I)) = 1
-                Next I
+                For NP = 1 To FL2LCom.Npoint
+                    II = NP * 2 - 1
+                    Fxstr = fr.ReadLine
+                    Cbuf = Fxstr.Split(","c)
+                    FL2LCom.Tfp(II) = CSng(Cbuf(1))
+                    FL2LCom.Tfp(II + 1) = CSng(Cbuf(2))
+                Next NP
             End If
-        Loop
-        fr.Close()
+            Do
+                Fxstr = fr.ReadLine
+                ' A file without the section ends here instead of reading on forever.
+                If Fxstr Is Nothing Then Throw New System.IO.EndOfStreamException()
+            Loop Until Fxstr = "＊＊ 要素辺の流出入量の出力 ＊＊"
+            Fxstr = fr.ReadLine
+
+            Do
+                Fxstr = fr.ReadLine
+                Cbuf = Fxstr.Split(","c)
+                ' A first field of 7 or more characters ends the edge rows.
+                If Len(Cbuf(0)) >= 7 Then Exit Do
+                For I = 1 To 3
+                    KPF(I) = CInt(Cbuf(I))
+                Next I
+                ' A negative value in column 5 flags all three nodes of that edge.
+                If CSng(Cbuf(5)) < 0 Then
+                    For I = 1 To 3
+                        KFLpoint(KPF(I)) = 1
+                    Next I
+                End If
+            Loop
+        Finally
+            fr.Close()
+        End Try
 
     End Sub
 #End Region
@@ -114,35 +120,41 @@ Public Class FL2LDat1
         Dim fr As System.IO.StreamReader
 
         fr = New System.IO.StreamReader(fxx)
-        Do
+        Try
+            Do
+                Fxstr = fr.ReadLine
+                ' A file without the section ends here instead of reading on forever.
+                If Fxstr Is Nothing Then Throw New System.IO.EndOfStreamException()
+            Loop Until Fxstr = "＊＊ 節点の結果出力 ＊＊"
             Fxstr = fr.ReadLine
-        Loop Until Fxstr = "＊＊ 節点の結果出力 ＊＊"
-        Fxstr = fr.ReadLine
-        For NP = 1 To FL2LCom.Npoint
-            II = NP * 2 - 1
+            For NP = 1 To FL2LCom.Npoint
+                II = NP * 2 - 1
+                Fxstr = fr.ReadLine
+                Cbuf = Fxstr.Split(","c)
+                FL2LCom.Tfp(II) = CSng(Cbuf(2))
+                FL2LCom.Tfp(II + 1) = CSng(Cbuf(3))
+            Next NP
+            Do
+                Fxstr = fr.ReadLine
+                If Fxstr Is Nothing Then Throw New System.IO.EndOfStreamException()
+            Loop Until Fxstr = "＊＊ 要素辺の流出入量の出力 ＊＊"
             Fxstr = fr.ReadLine
-            Cbuf = Fxstr.Split(","c)
-            FL2LCom.Tfp(II) = CSng(Cbuf(2))
-            FL2LCom.Tfp(II + 1) = CSng(Cbuf(3))
-        Next NP
-        Do
-            Fxstr = fr.ReadLine
-        Loop Until Fxstr = "＊＊ 要素辺の流出入量の出力 ＊＊"
-        Fxstr = fr.ReadLine
-        Do
-            Fxstr = fr.ReadLine
-            Cbuf = Fxstr.Split(","c)
-            If Len(Cbuf(0)) >= 7 Then Exit Do
-            For I = 1 To 3
-                KPF(I) = CInt(Cbuf(I))
-            Next I
-            If CSng(Cbuf(5)) < 0 Then
+            Do
+                Fxstr = fr.ReadLine
+                Cbuf = Fxstr.Split(","c)
+                If Len(Cbuf(0)) >= 7 Then Exit Do
                 For I = 1 To 3
-                    KFLpoint(KPF(I)) = 1
+                    KPF(I) = CInt(Cbuf(I))
                 Next I
-            End If
-        Loop
-        fr.Close()
+                If CSng(Cbuf(5)) < 0 Then
+                    For I = 1 To 3
+                        KFLpoint(KPF(I)) = 1
+                    Next I
+                End If
+            Loop
+        Finally
+            fr.Close()
+        End Try
 
         ' Flagged nodes that are also in Nrest or Kpflux are marked -1. Afterwards only those
         ' nodes stay as 1, and every other flagged node is cleared.
@@ -385,6 +397,7 @@ Public Class FL2LDat1
             If FL2LCom.KindFLSetb = 0 And FL2LCom.Nflowb > 0 Then
                 Ftbuf = "流跡線数を自動設定に変更してよいですか？"
                 If MsgBox(Ftbuf, MsgBoxStyle.YesNo, "自動設定の確認") <> MsgBoxResult.Yes Then
+                    FL2LCom.KindFLSet = 0
                     ic = 1
                     Exit Sub
                 End If
@@ -462,7 +475,12 @@ Public Class FL2LDat1
             ' Auto modes rebuild the start points and clear Fm, so a new output name is derived on
             ' save.
             If FL2LCom.KindFLSet > 0 Then
-                FLSetData()
+                Try
+                    FLSetData()
+                Catch ex As Exception
+                    MsgBox("FlowLiq結果ファイルを読み込めません！", MsgBoxStyle.OkOnly, "ファイルエラー")
+                    Exit Sub
+                End Try
                 FL2LCom.Fm = ""
                 FL2LCom.KdataChange = 1
                 FL2LCom.Nflowb = FL2LCom.Nflow
@@ -485,6 +503,7 @@ Public Class FL2LDat1
         Dim ic As Integer
 
         SpecSet(ic)
+        If ic > 0 Then Exit Sub
         If MsgBox("ファイルへ保存しますか？", MsgBoxStyle.YesNo, "ファイル保存") = MsgBoxResult.Yes Then
             If FL2LCom.Fm = "" And FL2LCom.Fstruct <> "" Then
                 FL2LCom.FileName(FL2LCom.Fstruct, Title)

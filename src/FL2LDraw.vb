@@ -8,6 +8,7 @@ Public Class FL2LDraw
     Dim DrawRatio As Single
     Dim Xm0, Ym0, Xm1, Ym1 As Single
     Dim Xmb, Ymb, Xmove, Ymove As Single
+    Dim Xma, Yma As Single '左ボタンを押した点'
     Dim XYfocus As Rectangle
     Dim KdispBStore(8) As Integer
     Dim KdispStore(8) As Integer
@@ -28,7 +29,9 @@ Public Class FL2LDraw
         Me.Close()
     End Sub
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        ' Shows elements 1..Nelem, and InitFlag 0 makes the axis range fit them.
+        ' Shows elements 1..Nelem, and InitFlag 0 makes the axis range fit them. KspecR 0 ends the
+        ' rectangle zoom's -1.
+        KspecR = 0
         KE1 = 1
         KE2 = Nelem
         Dim J As Integer
@@ -200,6 +203,7 @@ Public Class FL2LDraw
             Next J
         End If
         Pn.Dispose()
+        fontRef.Dispose() : fontNo.Dispose() : fontTitle.Dispose() : brsFore.Dispose()
 
         'ストア配列のシフト与件'
         If Nstore > 8 Then
@@ -393,11 +397,17 @@ Public Class FL2LDraw
                     Ymb = e.Y
                     Xmouse(1) = Xmb
                     Ymouse(1) = Ymb
+                    ' The press point stays the frame's anchor; a click without a drag gives an
+                    ' empty frame.
+                    Xma = Xmb : Yma = Ymb
+                    Xmouse(2) = Xmb : Ymouse(2) = Ymb
                     KmouseDrag = 1
                 End If
             Case Windows.Forms.MouseButtons.Middle
                 If e.X > 0 And e.Y > 0 And e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                     Xm0 = e.X : Ym0 = e.Y
+                    ' A release without a drag then moves nothing.
+                    Xm1 = Xm0 : Ym1 = Ym0
                 End If
             Case Windows.Forms.MouseButtons.Right
                 ' Undoes pan and zoom to get bitmap pixels. Example: e.X 200, Xmove -30, DrawRatio
@@ -439,6 +449,7 @@ Public Class FL2LDraw
                     End If
                     Xmb = e.X
                     Ymb = e.Y
+                    Xmouse(1) = Xma : Ymouse(1) = Yma
                     Xmouse(2) = Xmb
                     Ymouse(2) = Ymb
                     If Xmouse(1) > Xmouse(2) Then
@@ -565,6 +576,7 @@ Public Class FL2LDraw
         g.DrawString(Title, fontTitle, brsFore, 20, 20)
         ' Always printed at 600x450, whatever the box size.
         g.DrawImage(PictureBox1.Image, 20, 60, 600, 450)
+        fontTitle.Dispose() : fontNo.Dispose() : brsFore.Dispose()
     End Sub
     Private Sub FL2DDraw_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         If KmouseDchange > 0 Then Call ReDrawExe()

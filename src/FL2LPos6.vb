@@ -26,6 +26,9 @@ Public Class FL2LPos6
     Dim Ym1 As Single
     Dim Xmb As Single
     Dim Ymb As Single
+    ' The point where the left button was pressed.
+    Dim Xma As Single
+    Dim Yma As Single
     Dim Xmove As Single
     Dim Ymove As Single
     Dim XYfocus As Rectangle
@@ -487,6 +490,8 @@ Public Class FL2LPos6
                 VelCalc(ie, r1x, r1y, velx, vely)
 
                 vel = System.Math.Sqrt(velx * velx + vely * vely)
+                ' The flow stands still here, so the line ends at this point.
+                If (vel = 0) Then Exit Do
                 ' The time step makes every step move exactly DeltaStd along the velocity,
                 ' whatever the speed.
                 dtime = DeltaStd / vel
@@ -893,7 +898,9 @@ Public Class FL2LPos6
             KdrawElem(i) = 1
         Next
 
-        ' Recomputes the axis range for all elements; the stored flow lines are reused.
+        ' Recomputes the axis range for all elements; the stored flow lines are reused. Icheckb 0
+        ' ends the rectangle zoom's -1.
+        Icheckb = 0
         InitFlag = 0
 
         InitDrawExe()
@@ -994,6 +1001,13 @@ Public Class FL2LPos6
                 Xmouse(1) = Xmb
                 Ymouse(1) = Ymb
 
+                ' The press point stays the frame's anchor; a click without a drag gives an
+                ' empty frame.
+                Xma = Xmb
+                Yma = Ymb
+                Xmouse(2) = Xmb
+                Ymouse(2) = Ymb
+
                 KmouseDrag = 1
 
             End If
@@ -1004,6 +1018,9 @@ Public Class FL2LPos6
 
                 Xm0 = e.X
                 Ym0 = e.Y
+                ' A release without a drag then moves nothing.
+                Xm1 = Xm0
+                Ym1 = Ym0
 
             End If
 
@@ -1041,6 +1058,8 @@ Public Class FL2LPos6
                     Xmb = e.X
                     Ymb = e.Y
 
+                    Xmouse(1) = Xma
+                    Ymouse(1) = Yma
                     Xmouse(2) = Xmb
                     Ymouse(2) = Ymb
 
@@ -1272,7 +1291,9 @@ Public Class FL2LPos6
         ' Prints the scale-1 bitmap, not the zoomed view, stretched to 600x450 whatever the box
         ' size.
         gr.DrawImage(PictureBox1.Image, 20, lineY, 600, 450)
-
+        fntTitle.Dispose()
+        fnt.Dispose()
+        brush.Dispose()
 
     End Sub
 

@@ -30,6 +30,9 @@ Public Class FL2LPos7
     Dim Ym1 As Single
     Dim Xmb As Single
     Dim Ymb As Single
+    ' The point where the left button was pressed.
+    Dim Xma As Single
+    Dim Yma As Single
     Dim Xmove As Single
     Dim Ymove As Single
     Dim XYfocus As Rectangle
@@ -470,6 +473,8 @@ Public Class FL2LPos7
                 Call KHSolver(ite, 100, sbuf, sbuf2, s, t, xb, yb)
                 Call VelCalc(kelem, s, t, vx, vy)
                 v = Sqrt(vx * vx + vy * vy)
+                ' The flow stands still here, so the line ends at this point.
+                If v = 0 Then Exit Do
                 ' Each step moves DeltaStd along the velocity, and deltt is the time that takes at
                 ' speed v.
                 deltt = DeltaStd / v
@@ -1021,15 +1026,17 @@ Public Class FL2LPos7
                 Do
                     It1 = Now
                 Loop Until TimeLap(It0, It1) > TimeWait
-
-                PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
-                PictureBox1.Image = PicImage
-                gr = Graphics.FromImage(PictureBox1.Image)
-                gr.Clear(Color.White)
-                Call DrawExecute(gr)
-                gr.Dispose()
             End If
+
+            ' Every frame is drawn; a wait of 0 draws them as fast as they come.
+            PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
+            PictureBox1.Image = PicImage
+            gr = Graphics.FromImage(PictureBox1.Image)
+            gr.Clear(Color.White)
+            Call DrawExecute(gr)
+            gr.Dispose()
         Next i
+        Nfont.Dispose() : Nbrush.Dispose()
         Button2.Enabled = True
         Button2.Visible = True
 
@@ -1050,7 +1057,9 @@ Public Class FL2LPos7
 
         Dim ie As Integer
 
-        ' Flags every element visible, and InitFlag 0 refits the axes.
+        ' Flags every element visible, and InitFlag 0 refits the axes. Icheckb 0 ends the
+        ' rectangle zoom's -1.
+        Icheckb = 0
         KE1 = 1
         KE2 = Nelem
         For ie = 1 To Nelem
@@ -1142,6 +1151,10 @@ Public Class FL2LPos7
                 If e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                     Xmb = e.X : Ymb = e.Y
                     Xmouse(1) = Xmb : Ymouse(1) = Ymb
+                    ' The press point stays the frame's anchor; a click without a drag gives an
+                    ' empty frame.
+                    Xma = Xmb : Yma = Ymb
+                    Xmouse(2) = Xmb : Ymouse(2) = Ymb
                     KmouseDrag = 1
                 End If
             End If
@@ -1149,6 +1162,8 @@ Public Class FL2LPos7
             If e.X > 0 And e.Y > 0 Then
                 If e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                     Xm0 = e.X : Ym0 = e.Y
+                    ' A release without a drag then moves nothing.
+                    Xm1 = Xm0 : Ym1 = Ym0
                 End If
             End If
         End If
@@ -1185,6 +1200,7 @@ Public Class FL2LPos7
                         End If
                         Xmb = e.X
                         Ymb = e.Y
+                        Xmouse(1) = Xma : Ymouse(1) = Yma
                         Xmouse(2) = Xmb
                         Ymouse(2) = Ymb
                         If Xmouse(1) > Xmouse(2) Then

@@ -39,6 +39,22 @@ Public Class DataEntryTests
     End Sub
 
     <Fact>
+    Public Sub ResultFileWithoutItsSectionsIsRefused()
+        Dim rep() As String = IO.File.ReadAllLines(Stub("channel2.rep"))
+        ' Viscous results without the 等温流 line, and steady without the ＊＊ 速度・圧力等の出力 ＊＊ section.
+        IO.File.WriteAllLines(Stub("nomark.rep"), rep.Where(Function(l) l <> "等温流"))
+        IO.File.WriteAllLines(Stub("steady.rep"), rep.Select(Function(l) l.Replace("非定常解析,1", "非定常解析,0")))
+        Dim said As List(Of String) = Nothing
+        For Each pair As String() In {New String() {"channel", "channel2"}, New String() {"channel2", "nomark"}, New String() {"channel2", "steady"}, New String() {"channel2", "channel"}}
+            Assert.Null(DataEntry(pair(0), 2, said, pair(1)))
+            Assert.Equal({"FlowLiq結果ファイルを読み込めません！"}, said)
+            Find(Of FL2LDat1)().Dispose()
+        Next
+        ' No file is left held open: the right pair then goes through.
+        Assert.NotNull(DataEntry("channel", 2, said))
+    End Sub
+
+    <Fact>
     Public Sub TableTakesNodeNumbersAndCoordinates()
         Dim said As List(Of String) = Nothing
         Dim dat2 As FL2LDat2 = DataEntry("channel", 2, said)
@@ -76,6 +92,7 @@ Public Class DataEntryTests
         Dim dat2 As FL2LDat2 = DataEntry("channel", 1, said)
         dat2.Button1.PerformClick()
         Dim draw As FL2LDraw = Find(Of FL2LDraw)()
+        DragFrameAndPan(draw, draw.PictureBox1)
         Dim pic As Bitmap = CType(draw.PictureBox1.Image, Bitmap)
         Dim xs As Single = 0, ys As Single = 1
         FL2LCom.XYCalc2(FL2LCom.Kaxis, xs, ys)

@@ -33,8 +33,22 @@ Public Class DisplayTests
         Dim e1() As Single = LineEnd(pos6, 1), e2() As Single = LineEnd(pos6, 2)
         Assert.Equal(4.0, e1(0), 1) : Assert.Equal(1.8, e1(1), 1)
         Assert.Equal(3.16, e2(0), 1) : Assert.Equal(2.0, e2(1), 1)
+        DragFrameAndPan(pos6, pos6.PictureBox1)
         pos6.Button2.PerformClick()
         Assert.NotNull(Find(Of FL2LPos5)())
+    End Sub
+
+    <Fact>
+    Public Sub LineEndsWhereTheFlowStandsStill()
+        Dim rep() As String = IO.File.ReadAllLines(Stub("channel.rep"))
+        Dim at As Integer = Array.IndexOf(rep, "＊＊ 節点の結果出力 ＊＊") + 2
+        For n As Integer = 0 To 36
+            rep(at + n) = (n + 1) & ",0,0,0"
+        Next
+        IO.File.WriteAllLines(Stub("still.rep"), rep)
+        IO.File.Copy(Stub("channel.dat"), Stub("still.dat"), True)
+        Assert.Equal({0.0F, 1.0F}, LineEnd(Show(Of FL2LPos6)("still", "", 1.0F), 1))
+        Assert.Equal({0.0F, 1.0F}, LineEnd(Show(Of FL2LPos7)("still", "", 1.0F), 1))
     End Sub
 
     <Fact>
@@ -63,6 +77,12 @@ Public Class DisplayTests
         tm.Stop()
         Assert.Equal(0, first)
         Assert.True(seen > first)
+        ' With no wait the frames are drawn all the same: the last one is on the picture.
+        pos7.TextBox2.Text = "6" : pos7.TextBox1.Text = "0"
+        Answer(Sub() pos7.Button1.PerformClick())
+        Dim pic As Bitmap = CType(pos7.PictureBox1.Image, Bitmap)
+        Assert.Equal(Color.White.ToArgb(), pic.GetPixel(pic.Width - 5, pic.Height - 5).ToArgb())
+        DragFrameAndPan(pos7, pos7.PictureBox1)
     End Sub
 
     <Fact>

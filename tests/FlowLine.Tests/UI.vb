@@ -79,13 +79,36 @@ Public MustInherit Class FormTest
         Return CType(owner.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), T)
     End Function
 
+    ''' <summary>A mouse event on the picture, as a press, drag or release of the user.</summary>
+    Protected Shared Sub Mouse(ByVal pic As Control, ByVal kind As String, ByVal button As MouseButtons, ByVal x As Integer, ByVal y As Integer)
+        GetType(Control).GetMethod("OnMouse" & kind, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(
+            pic, {New MouseEventArgs(button, 1, x, y, 0)})
+    End Sub
+
+    ''' <summary>
+    ''' A left drag from (300,300) over (200,200) to (100,250) gives the frame x 100..300, y
+    ''' 250..300; a middle drag of (60,30), then a middle click, pans by (60,30).
+    ''' </summary>
+    Protected Shared Sub DragFrameAndPan(ByVal form As Form, ByVal pic As Control)
+        Mouse(pic, "Down", MouseButtons.Left, 300, 300)
+        Mouse(pic, "Move", MouseButtons.Left, 200, 200)
+        Mouse(pic, "Move", MouseButtons.Left, 100, 250)
+        Assert.Equal({100.0F, 300.0F, 250.0F, 300.0F}, {FL2LCom.Xmouse(1), FL2LCom.Xmouse(2), FL2LCom.Ymouse(1), FL2LCom.Ymouse(2)})
+        Mouse(pic, "Down", MouseButtons.Middle, 200, 200)
+        Mouse(pic, "Move", MouseButtons.Middle, 260, 230)
+        Mouse(pic, "Up", MouseButtons.Middle, 260, 230)
+        Mouse(pic, "Down", MouseButtons.Middle, 100, 100)
+        Mouse(pic, "Up", MouseButtons.Middle, 100, 100)
+        Assert.Equal({60.0F, 30.0F}, {Field(Of Single)(form, "Xmove"), Field(Of Single)(form, "Ymove")})
+    End Sub
+
     ''' <summary>FL2LDat1 filled in and 設定 clicked: returns the start-point table it opens.</summary>
-    Protected Shared Function DataEntry(ByVal fstruct As String, ByVal mode As Integer, ByRef said As List(Of String)) As FL2LDat2
+    Protected Shared Function DataEntry(ByVal fstruct As String, ByVal mode As Integer, ByRef said As List(Of String), Optional ByVal fresult As String = Nothing) As FL2LDat2
         Dim dat1 As New FL2LDat1
         dat1.Show()
         dat1.TextBox1.Text = "水路"
         dat1.TextBox3.Text = Stub(fstruct & ".dat")
-        dat1.TextBox4.Text = Stub(fstruct & ".rep")
+        dat1.TextBox4.Text = Stub(If(fresult, fstruct) & ".rep")
         If mode = 1 Then dat1.RadioButton2.Checked = True Else dat1.RadioButton3.Checked = True
         said = Answer(Sub() dat1.Button1.PerformClick())
         Return Find(Of FL2LDat2)()
