@@ -441,9 +441,9 @@ Module FL2LCom
     End Sub
     Sub FileName(ByVal fxx As String, ByRef fxb As String)
         Dim i As Integer
-        ' Cuts at the first "." anywhere in the string, so a dot in a folder name ends the result
-        ' there.
-        i = InStr(fxx, ".")
+        ' Cuts at the last "." of the file name, so a dot in a folder name stays.
+        i = InStrRev(fxx, ".")
+        If i < InStrRev(fxx, "\") Or i < InStrRev(fxx, "/") Then i = 0
         If i > 0 Then
             fxb = Left(fxx, i - 1)
         Else

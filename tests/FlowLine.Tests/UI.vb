@@ -8,8 +8,7 @@ Imports System.Reflection
 ''' Each test starts with no form open and the shared state of a fresh start.
 ''' </summary>
 Public MustInherit Class FormTest
-    ' The stand-in FlowLiq files, copied to a folder whose path has no dot, since FileName cuts a
-    ' name at the first dot.
+    ' The stand-in FlowLiq files, copied to a folder of their own, where the tests also write.
     Protected Shared ReadOnly Work As String = MakeWork()
 
     Private Shared Function MakeWork() As String
