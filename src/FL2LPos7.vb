@@ -977,6 +977,7 @@ Public Class FL2LPos7
         Dim It0 As Date
         Dim It1 As Date
         Dim gr As Graphics
+        Dim oldImage As Bitmap
 
         PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
         PictureBox1.Image = PicImage
@@ -1028,9 +1029,12 @@ Public Class FL2LPos7
                 Loop Until TimeLap(It0, It1) > TimeWait
             End If
 
-            ' Every frame is drawn; a wait of 0 draws them as fast as they come.
+            ' Every frame is drawn; a wait of 0 draws them as fast as they come. The frame it
+            ' replaces is shown no more, and its memory is given back at once.
+            oldImage = PicImage
             PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
             PictureBox1.Image = PicImage
+            oldImage.Dispose()
             gr = Graphics.FromImage(PictureBox1.Image)
             gr.Clear(Color.White)
             Call DrawExecute(gr)
