@@ -393,7 +393,7 @@ Public Class FL2LDat1
                 FL2LCom.KindFLSet = 2
             End If
             ' Confirmation is asked only when switching from manual mode that already had lines.
-            ' Answering No returns ic=1 and leaves Nskip and the file names unchanged.
+            ' Answering No returns ic=1 and leaves the mode, Nskip and the file names unchanged.
             If FL2LCom.KindFLSetb = 0 And FL2LCom.Nflowb > 0 Then
                 Ftbuf = "流跡線数を自動設定に変更してよいですか？"
                 If MsgBox(Ftbuf, MsgBoxStyle.YesNo, "自動設定の確認") <> MsgBoxResult.Yes Then
