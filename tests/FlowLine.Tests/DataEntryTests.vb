@@ -120,8 +120,7 @@ Public Class DataEntryTests
         ' Right-click in element 8, (3..4, 1..2).
         Dim xs As Single = 3.5F, ys As Single = 1.5F
         FL2LCom.XYCalc2(FL2LCom.Kaxis, xs, ys)
-        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(
-            draw.PictureBox1, {New MouseEventArgs(MouseButtons.Right, 1, CInt(xs), CInt(ys), 0)})
+        Mouse(draw.PictureBox1, "Down", MouseButtons.Right, CInt(xs), CInt(ys))
         Assert.Equal(8, FL2LCom.KmouseElem)
         Dim draw2 As FL2LDraw2 = Find(Of FL2LDraw2)()
         Assert.StartsWith("節点 37", CStr(draw2.ListBox1.Items(4)))
