@@ -367,7 +367,7 @@ Module FL2LCom
     End Sub
     Sub Elem2DPrep()
         Dim ie As Integer
-        Dim xmax1, ymin1, ymax1, aspt As Single
+        Dim xmax1, ymax1, aspt As Single
         ReDim KdrawElem(Nelem)
         KE1 = 1 : KE2 = Nelem
         KnumDisp = 0 : KnumSize = 8

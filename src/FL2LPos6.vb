@@ -158,7 +158,7 @@ Public Class FL2LPos6
 
     Private Sub DrawExecute(ByRef gr As Graphics)
 
-        Dim i, k, icheck As Integer
+        Dim k, icheck As Integer
         Dim delX, delY, axislen2, axislen3, xgrid, ygrid, ratio As Single
 
         ' The width box is read first, so a new width applies to this draw.
@@ -247,10 +247,10 @@ Public Class FL2LPos6
                                         ByVal xb As Single, ByVal yb As Single)
 
         Dim i, ip1, ip2, ic0, i1, i2, k As Integer
-        Dim kpass, id, ir As Integer
+        Dim kpass, ir As Integer
         Dim xsum, ysum As Single
         Dim xp1, yp1, xp2, yp2, xtemp As Single
-        Dim xsize, ysize, xtemp2, ytemp2 As Single
+        Dim xsize, ysize, ytemp2 As Single
         Dim area As Single
         Dim xtri(3), ytri(3) As Single
 
@@ -442,8 +442,8 @@ Public Class FL2LPos6
     Private Sub FlowLineCalc(ByRef ik As Integer)
 
         Dim iflag, ip, ic, ic2, kelem, kelem2 As Integer
-        Dim i, k, ie As Integer
-        Dim x0, y0, r1x, r1y, r2x, r2y, r3x, r3y, dF As Single
+        Dim k, ie As Integer
+        Dim x0, y0, r1x, r1y, r2x, r2y As Single
         Dim velx, vely, vel, dtime As Single
         Dim xi2, yi2, xc, yc As Single
 
@@ -634,7 +634,6 @@ Public Class FL2LPos6
     Private Sub InitDrawExe()
 
         Dim gr As Graphics
-        Dim widthSet, heightSet As Integer
 
         PictureBox1.Image = PicImage
 
@@ -675,7 +674,7 @@ Public Class FL2LPos6
         'output k: iterate times
         's,t: 終了後の座標（このルーチンでは初期推定値で）
 
-        Dim kc, kf, k2, kbase, kbase2 As Integer
+        Dim kc, kbase, kbase2 As Integer
         Dim i, ic As Integer
         Dim dratio0, stemp, s2 As Single
         Dim xvar00() As Single

@@ -161,11 +161,9 @@ Public Class FL2LPos7
         Call TextInputAll()
         Dim DotX As Single
         Dim DotY As Single
-        Dim ichk As Integer
         Dim icheck As Integer
         Dim rangeX As Single
         Dim rangeY As Single
-        Dim rx As Single
         Dim ratio As Single
         Dim xsize As Single
         Dim ysize As Single
@@ -209,7 +207,6 @@ Public Class FL2LPos7
 
     Private Sub DrawExecute2x(ByRef gr As Graphics)
 
-        Dim ichk As Integer
         Dim icheck As Integer
 
         icheck = Icheckb
@@ -419,7 +416,6 @@ Public Class FL2LPos7
 
         Dim l As Integer
         Dim it As Integer
-        Dim it2 As Integer
         Dim ite As Integer
         Dim k As Integer
         Dim kbuf As Integer
@@ -441,8 +437,6 @@ Public Class FL2LPos7
         Dim y As Single
         Dim x2 As Single
         Dim y2 As Single
-        Dim xc As Single
-        Dim yc As Single
 
         For l = 1 To Nflow
             xb = Xstart(l)
@@ -525,7 +519,6 @@ Public Class FL2LPos7
 
         Dim l As Integer
         Dim k As Integer
-        Dim i As Integer
         Dim j As Integer
         Dim kk As Integer
         Dim kx As Integer
@@ -1256,7 +1249,6 @@ Public Class FL2LPos7
 
         Dim gr As Graphics
         Dim ic As Integer
-        Dim k As Integer
         Dim ki As Integer
         Dim ke1buf As Integer
         Dim ke2buf As Integer
@@ -1334,7 +1326,6 @@ Public Class FL2LPos7
             Exit Sub
         End If
 
-        Dim d As System.Drawing.Rectangle
         Dim gr As Graphics
         Dim w As Integer
         Dim h As Integer
@@ -1406,7 +1397,6 @@ Public Class FL2LPos7
 
         Dim label4 As String
         Dim rtime As Single
-        Dim ic As Integer
         ReDim Xmouse(2)
         ReDim Ymouse(2)
 
