@@ -249,8 +249,8 @@ Public Class FL2LPos6
         Dim i, ip1, ip2, ic0, i1, i2, k As Integer
         Dim kpass, ir As Integer
         Dim xsum, ysum As Single
-        Dim xp1, yp1, xp2, yp2, xtemp As Single
-        Dim xsize, ysize, ytemp2 As Single
+        Dim xp1, yp1, xp2, yp2 As Single
+        Dim xmin, xmax, ymin, ymax As Single
         Dim area As Single
         Dim xtri(3), ytri(3) As Single
 
@@ -261,36 +261,36 @@ Public Class FL2LPos6
             XE(ic0) = X(k)
             YE(ic0) = Y(k)
             If (ic0 = 1) Then
-                xsize = XE(ic0)
-                xtemp = xsize
-                ysize = YE(ic0)
-                ytemp2 = ysize
+                xmin = XE(ic0)
+                xmax = xmin
+                ymin = YE(ic0)
+                ymax = ymin
             Else
-                If (XE(ic0) < xsize) Then
-                    xsize = XE(ic0)
-                ElseIf (XE(ic0) > xtemp) Then
-                    xtemp = XE(ic0)
+                If (XE(ic0) < xmin) Then
+                    xmin = XE(ic0)
+                ElseIf (XE(ic0) > xmax) Then
+                    xmax = XE(ic0)
                 End If
-                If (YE(ic0) < ysize) Then
-                    ysize = YE(ic0)
-                ElseIf (YE(ic0) > ytemp2) Then
-                    ytemp2 = YE(ic0)
+                If (YE(ic0) < ymin) Then
+                    ymin = YE(ic0)
+                ElseIf (YE(ic0) > ymax) Then
+                    ymax = YE(ic0)
                 End If
             End If
         Next
 
         kpass = 0
 
-        If (xb < xsize) Then
+        If (xb < xmin) Then
             kpass = 1
-        ElseIf (xb > xtemp) Then
+        ElseIf (xb > xmax) Then
             kpass = 1
         End If
 
         If (kpass = 0) Then
-            If (yb < ysize) Then
+            If (yb < ymin) Then
                 kpass = 1
-            ElseIf (yb > ytemp2) Then
+            ElseIf (yb > ymax) Then
                 kpass = 1
             End If
         End If

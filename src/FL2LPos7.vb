@@ -240,7 +240,7 @@ Public Class FL2LPos7
         Dim j As Integer
         Dim k As Integer
         Dim L As Integer
-        Dim [In] As Integer
+        Dim kpass As Integer
         Dim j1 As Integer
         Dim j2 As Integer
         Dim ip As Integer
@@ -278,22 +278,22 @@ Public Class FL2LPos7
             End If
         Next i
 
-        [In] = 0
+        kpass = 0
         If (xb < xmin) Then
-            [In] = 1
+            kpass = 1
         ElseIf (xb > xmax) Then
-            [In] = 1
+            kpass = 1
         End If
 
-        If ([In] = 0) Then
+        If (kpass = 0) Then
             If (yb < ymin) Then
-                [In] = 1
+                kpass = 1
             ElseIf (yb > ymax) Then
-                [In] = 1
+                kpass = 1
             End If
         End If
 
-        If ([In] = 0) Then
+        If (kpass = 0) Then
             x1 = 0.0
             y1 = 0.0
             For i = 1 To 8
