@@ -159,16 +159,16 @@ Public Class FL2LPos6
     Private Sub DrawExecute(ByRef gr As Graphics)
 
         Dim k, icheck As Integer
-        Dim delX, delY, axislen2, axislen3, xgrid, ygrid, ratio As Single
+        Dim delX, delY, xlen, ylen, dpix, dpiy, ratio As Single
 
         ' The width box is read first, so a new width applies to this draw.
         TextInputAll()
 
-        xgrid = gr.DpiX
-        ygrid = gr.DpiY
+        dpix = gr.DpiX
+        dpiy = gr.DpiY
 
-        axislen2 = Xupper - Xlower
-        axislen3 = Yupper - Ylower
+        xlen = Xupper - Xlower
+        ylen = Yupper - Ylower
 
         icheck = Icheckb
 
@@ -223,7 +223,7 @@ Public Class FL2LPos6
 
         End If
 
-        DrawScale(Kaxis, xgrid, ygrid, axislen2, axislen3, _
+        DrawScale(Kaxis, dpix, dpiy, xlen, ylen, _
                                 XaxisMin, XaxisMax, YaxisMin, YaxisMax)
 
         If (KcomSide = 0) Then
