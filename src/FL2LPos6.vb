@@ -830,13 +830,9 @@ Public Class FL2LPos6
 
     Private Sub TextInputAll()
 
-        Dim kc As Integer
-
         ' Non-numeric text gives 0, which becomes 1. Val returns a Double, so 2.7 rounds to 3 on
         ' assignment.
-        kc = Val(TextBox1.Text)
-
-        LineWidth = kc
+        LineWidth = Val(TextBox1.Text)
 
         If (LineWidth < 1) Then
             LineWidth = 1
@@ -1260,7 +1256,6 @@ Public Class FL2LPos6
         Dim fnt As System.Drawing.Font
         Dim fntTitle As System.Drawing.Font
         Dim brush As System.Drawing.Brush
-        Dim str As String
         Dim lineY As Integer
 
         gr = e.Graphics
@@ -1277,14 +1272,12 @@ Public Class FL2LPos6
         If (Kaxis > 0) Then
 
             lineY = lineY + 20
-            str = "    ＜右直角回転で表示＞"
-            gr.DrawString(str, fnt, brush, 20, lineY)
+            gr.DrawString("    ＜右直角回転で表示＞", fnt, brush, 20, lineY)
 
         End If
 
-        str = Lab5Buf
         lineY = lineY + 20
-        gr.DrawString(str, fnt, brush, 20, lineY)
+        gr.DrawString(Lab5Buf, fnt, brush, 20, lineY)
 
         lineY = lineY + 20
         ' Prints the scale-1 bitmap, not the zoomed view, stretched to 600x450 whatever the box
