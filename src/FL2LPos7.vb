@@ -165,8 +165,6 @@ Public Class FL2LPos7
         Dim rangeX As Single
         Dim rangeY As Single
         Dim ratio As Single
-        Dim xsize As Single
-        Dim ysize As Single
 
         DotX = gr.DpiX
         DotY = gr.DpiY
@@ -184,11 +182,6 @@ Public Class FL2LPos7
         If (InitFlag = 0) Then
             ratio = 1.2
             Call AxisCheck(icheck, KE1, KE2, ratio, XaxisMin, XaxisMax, YaxisMin, YaxisMax)
-            xsize = XaxisMax - XaxisMin
-            ysize = YaxisMax - YaxisMin
-            If (ysize > xsize) Then
-                xsize = ysize
-            End If
         End If
 
         Call DrawScale(Kaxis, DotX, DotY, rangeX, rangeY, XaxisMin, XaxisMax, YaxisMin, YaxisMax)
@@ -974,8 +967,6 @@ Public Class FL2LPos7
 
         PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
         PictureBox1.Image = PicImage
-        Dim Nfont As Font = New Font("ＭＳ ゴシック", 9)
-        Dim Nbrush As New SolidBrush(Color.Green)
 
         Call InitialSetA()
         ' Back is hidden while the loop runs, because DrawExecute calls DoEvents and a click could
@@ -1033,7 +1024,6 @@ Public Class FL2LPos7
             Call DrawExecute(gr)
             gr.Dispose()
         Next i
-        Nfont.Dispose() : Nbrush.Dispose()
         Button2.Enabled = True
         Button2.Visible = True
 
@@ -1358,9 +1348,7 @@ Public Class FL2LPos7
 
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
 
-        Dim label6 As String
-        Dim size As Single
-        Dim m As Integer
+        Dim lineY As Integer
         Dim G As Graphics
         Dim f1 As Font
         Dim f2 As Font
@@ -1373,29 +1361,24 @@ Public Class FL2LPos7
         G.DrawString(Title, f1, b1, 20, 20)
         G.DrawString(LabBuf, f2, b1, 20, 40)
 
-        m = 40
+        lineY = 40
         If Kaxis > 0 Then
-            size = 20
-            m = m + size
-            label6 = "    ＜右直角回転で表示＞"
-            G.DrawString(label6, f2, b1, 20, m)
+            lineY = lineY + 20
+            G.DrawString("    ＜右直角回転で表示＞", f2, b1, 20, lineY)
         End If
-        label6 = Lab5Buf
 
-        size = 20
-        m = m + size
-        G.DrawString(label6, f2, b1, 20, m)
+        lineY = lineY + 20
+        G.DrawString(Lab5Buf, f2, b1, 20, lineY)
 
-        size = 20
-        m = m + size
+        lineY = lineY + 20
         ' Prints the on-screen bitmap at a fixed 600x450, whatever the picture size.
-        G.DrawImage(PictureBox1.Image, 20, m, 600, 450)
+        G.DrawImage(PictureBox1.Image, 20, lineY, 600, 450)
 
     End Sub
 
     Private Sub FL2LPos7_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim label4 As String
+        Dim strBuf As String
         Dim rtime As Single
         ReDim Xmouse(2)
         ReDim Ymouse(2)
@@ -1414,18 +1397,18 @@ Public Class FL2LPos7
             rtime = FL2LCom.TimeMax * Ktime / Ntime
             LabBuf = "時間＝" + Str(rtime)
         End If
-        Lab5Buf = "流跡線図　　　" + "軸方向長さの基準分割数＝" + Str(MeshStd)
+        Lab5Buf = "流跡線図　　　軸方向長さの基準分割数＝" + Str(MeshStd)
 
         If Kaxis > 0 Then
             Label3.Visible = True
         Else
             Label3.Visible = False
         End If
-        label4 = Title
+        strBuf = Title
         If Mstat > 0 Then
-            label4 = label4 + "　　　" + LabBuf
+            strBuf = strBuf + "　　　" + LabBuf
         End If
-        Label1.Text = label4 + vbCrLf + Lab5Buf
+        Label1.Text = strBuf + vbCrLf + Lab5Buf
 
         If KcomSide = 0 Then
             RadioButton1.Checked = True
@@ -1436,8 +1419,6 @@ Public Class FL2LPos7
         NFrame = 100
         TimeWait = 0.1
         NFdisp = 5
-        NFrame = 100
-        TimeWait = 0.1
         ' The boxes are filled before InitialSetS because InitialSetA reads them back. Flow lines
         ' must exist before the first draw.
         Call TextDispAnim()
