@@ -22,7 +22,7 @@ Public Class FL2LPos7
     Dim DeltaStd As Single
     Dim DeltaTime As Single
     Dim DrawRatio As Single
-    Dim TimeMax As Single
+    Dim TimeFlowMax As Single
     Dim TimeWait As Single
     Dim Xm0 As Single
     Dim Ym0 As Single
@@ -652,7 +652,7 @@ Public Class FL2LPos7
         ReDim NPflow(Nflow, NFdisp)
         ReDim TimeSum(Nflow, NFdisp)
 
-        TimeMax = 0.0
+        TimeFlowMax = 0.0
         For j = 1 To Nflow
             ' "/" gives a fraction that is rounded when assigned to nadd. Example: NFmax 120 and
             ' NFdisp 5 give nadd 24, so markers start at steps 0, 24, 48, 72 and 96.
@@ -663,13 +663,13 @@ Public Class FL2LPos7
                 TimeSum(j, k) = TimeFlow(j, it)
                 it = it + nadd
             Next k
-            If TimeFlow(j, NFmax(j)) > TimeMax Then
-                TimeMax = TimeFlow(j, NFmax(j))
+            If TimeFlow(j, NFmax(j)) > TimeFlowMax Then
+                TimeFlowMax = TimeFlow(j, NFmax(j))
             End If
         Next j
         ' Every marker advances the same time per frame, so the longest line takes NFrame frames.
-        ' Example: TimeMax 50 and NFrame 100 give 0.5.
-        DeltaTime = TimeMax / NFrame
+        ' Example: TimeFlowMax 50 and NFrame 100 give 0.5.
+        DeltaTime = TimeFlowMax / NFrame
 
     End Sub
 
@@ -1394,7 +1394,7 @@ Public Class FL2LPos7
         If Mstat = 0 Then
             LabBuf = ""
         Else
-            rtime = FL2LCom.TimeMax * Ktime / Ntime
+            rtime = TimeMax * Ktime / Ntime
             LabBuf = "時間＝" + Str(rtime)
         End If
         Lab5Buf = "流跡線図　　　軸方向長さの基準分割数＝" + Str(MeshStd)
