@@ -578,10 +578,10 @@ Public Class FL2LDraw
         g.DrawImage(PictureBox1.Image, 20, 60, 600, 450)
         fontTitle.Dispose() : fontNo.Dispose() : brsFore.Dispose()
     End Sub
-    Private Sub FL2DDraw_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub FL2LDraw_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         If KmouseDchange > 0 Then Call ReDrawExe()
     End Sub
-    Private Sub FL2DDraw_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
+    Private Sub FL2LDraw_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         ' Escape clears the highlighted element; nothing is redrawn if none is set.
         If e.KeyChar = ChrW(27) And KmouseElem > 0 Then
             KmouseElem = 0
@@ -589,7 +589,7 @@ Public Class FL2LDraw
         End If
     End Sub
 
-    Private Sub FL2DDraw_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FL2LDraw_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ReDim Xmouse(2) : ReDim Ymouse(2)
         If Kscreen = 0 Then
@@ -611,7 +611,7 @@ Public Class FL2LDraw
         Call InitDrawExe()
     End Sub
 
-    Private Sub FL2DDraw_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ResizeEnd
+    Private Sub FL2LDraw_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.ResizeEnd
         ' Ignored until the first draw has set InitFlag.
         If InitFlag <= 0 Then Exit Sub
         ' Same minimum as the standard window size set in Button6.
