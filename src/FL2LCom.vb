@@ -133,11 +133,11 @@ Module FL2LCom
             ' see it.
             If dd(0) <> "プログラム名" Then
                 MsgBox("構造のUTF-8データファイルとは違います！", , "データエラー")
-                stF.Close() : Return
+                Return
             End If
             If dd(1) <> "FlowLiq" Then
                 MsgBox("構造データファイルが違います！", , "データエラー")
-                stF.Close() : Return
+                Return
             End If
             Title = stF.ReadLine()
             dd = stF.ReadLine().Split(",") : Ntype = dd(1)
@@ -273,7 +273,7 @@ Module FL2LCom
         VStr = "プログラム名,FlowLine" : stF.WriteLine(VStr)
         stF.WriteLine(Title)
         VStr = "［構造データファイル］," + Fstruct : stF.WriteLine(VStr)
-        VStr = "［解析結果ファイル］," + (Fy) : stF.WriteLine(VStr)
+        VStr = "［解析結果ファイル］," + Fy : stF.WriteLine(VStr)
         VStr = "問題のタイプ," + Str(Ntype) : stF.WriteLine(VStr)
         VStr = "流跡線数," + Str(Nflow) : stF.WriteLine(VStr)
         VStr = "流跡線指定データ（No.、色番号、節点番号、"
